@@ -50,4 +50,130 @@ Public Class Form1Tests
         Assert.Equal(-1, Ax.REL_DeviceNo)
         Assert.Equal(TxI2C_Speed.Normal100kHz, Ax.I2C_Speed)
     End Sub
+
+    <Fact>
+    Public Sub J2_DeviceChoiceSetsIndexLessOne()
+        F("ComboBox1").SelectedIndex = 3
+        Assert.Equal(2, Ax.REL_DeviceNo)
+    End Sub
+
+    <Fact>
+    Public Sub J3_AllRelaysOnAndOff()
+        F("ComboBox1").SelectedIndex = 1
+        Click("Button1")
+        Assert.Equal(&HFF, Ax.REL_Status)
+        Click("Button3")
+        Assert.Equal(0, Ax.REL_Status)
+    End Sub
+
+    <Fact>
+    Public Sub J4_ToggleAllKeepsToTheEightRelays()
+        F("ComboBox1").SelectedIndex = 1
+        Click("Button4")
+        Assert.Equal(&HFF, Ax.REL_Status)
+        Click("Button4")
+        Assert.Equal(0, Ax.REL_Status)
+    End Sub
+
+    <Fact>
+    Public Sub J5_ToggleRel1FlipsOnlyTheFirstRelay()
+        F("ComboBox1").SelectedIndex = 1
+        Click("Button1")
+        Click("Button5")
+        Assert.Equal(&HFE, Ax.REL_Status)
+        Click("Button5")
+        Assert.Equal(&HFF, Ax.REL_Status)
+    End Sub
+
+    <Fact>
+    Public Sub J6_RelayStatusChangeShowsTheStatus()
+        F("ComboBox1").SelectedIndex = 1
+        Click("Button1")
+        Assert.Equal("Status = 255", F("Label1").Text)
+        Click("Button5")
+        Assert.Equal("Status = 254", F("Label1").Text)
+    End Sub
+
+    <Fact>
+    Public Sub J7_LedBlinkWalksOneBitAndWraps()
+        F("ComboBox1").SelectedIndex = 1
+        For Each expected As String In {"80", "40", "20", "10", "08", "04", "02", "01", "80"}
+            Click("Button11")
+            Assert.Equal(expected, Bus("40 09", 1))
+        Next
+        Assert.Equal("00", Bus("40 00", 1))
+    End Sub
+
+    <Fact>
+    Public Sub J8_WriteEepromWritesTheTextsBytes()
+        F("ComboBox1").SelectedIndex = 1
+        F("TextBox1").Text = "AB"
+        Click("Button13")
+        Assert.Equal("41 42 00", Bus("A0 00", 3))
+    End Sub
+
+    <Fact>
+    Public Sub J9_ReadEepromShowsSevenBytes()
+        F("ComboBox1").SelectedIndex = 1
+        F("TextBox1").Text = "AB"
+        Click("Button13")
+        Click("Button12")
+        Assert.Equal("41 42 00 00 00 00 00", F("Label4").Text)
+    End Sub
+
+    <Fact>
+    Public Sub J10_ReadAdcShowsVolts()
+        F("ComboBox1").SelectedIndex = 1
+        Click("Button14")
+        Assert.Equal("2.505612 V", F("Label5").Text)
+    End Sub
+
+    <Fact>
+    Public Sub J11_SweepDacEndsAtFullScale()
+        F("ComboBox1").SelectedIndex = 1
+        Click("Button15")
+        Assert.Equal("100%", F("Label3").Text)
+        Assert.Equal("FF C0", Bus("90 00", 2))
+    End Sub
+
+    <Fact>
+    Public Sub J12_ReadTempShowsDegreesAndBytes()
+        F("ComboBox1").SelectedIndex = 1
+        Click("Button2")
+        Assert.Equal("19.50°C 13 80hex", F("Label6").Text)
+    End Sub
+
+    <Fact>
+    Public Sub J13_SpeedListSetsTheSpeedInItsOrder()
+        F("ComboBox2").SelectedIndex = 3
+        Assert.Equal(TxI2C_Speed.High750kHz, Ax.I2C_Speed)
+        F("ComboBox2").SelectedIndex = 0
+        Assert.Equal(TxI2C_Speed.Slow20kHz, Ax.I2C_Speed)
+    End Sub
+
+    <Fact>
+    Public Sub ButtonsChangeNothingWithoutABoard()
+        For Each device As Integer In {0, 2}
+            F("ComboBox1").SelectedIndex = device
+            Click("Button1")
+            Click("Button13")
+            Click("Button12")
+            Assert.Equal("DAC A", F("Label1").Text)
+            Assert.Equal("", F("Label4").Text)
+        Next
+        F("ComboBox1").SelectedIndex = 1
+        Assert.Equal(0, Ax.REL_Status)
+        Assert.Equal("00", Bus("A0 00", 1))
+    End Sub
+
+    <Fact>
+    Public Sub WriteEepromTakesOneDigitBytesAndNoByteForEmptyText()
+        F("ComboBox1").SelectedIndex = 1
+        F("TextBox1").Text = vbTab & "A"
+        Click("Button13")
+        Assert.Equal("09 41", Bus("A0 00", 2))
+        F("TextBox1").Text = ""
+        Click("Button13")
+        Assert.Equal("09 41", Bus("A0 00", 2))
+    End Sub
 End Class
