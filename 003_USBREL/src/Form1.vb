@@ -140,9 +140,11 @@ Public Class Form1
 
         AxUSBRELX1.HexToValue(T_MI, D)
         AxUSBRELX1.HexToValue(T_LS, D1)
+        If D > 127 Then D = D - 256
 
         Dim TempInC As Single
-        ' Whole degrees plus the second byte as 1/256 fractions; e.g. 19 and 128 give 19.50.
+        ' Signed whole degrees plus the second byte as 1/256 fractions; e.g. 19 and 128 give 19.50,
+        ' 255 and 128 give -0.50.
         TempInC = (D + (D1 / 256))
         Label6.Text = Format(TempInC, "0.00").ToString + "°C" + " " + Response + "hex"
 

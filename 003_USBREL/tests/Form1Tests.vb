@@ -8,10 +8,15 @@ Imports Xunit
 Public Class Form1Tests
     Implements IDisposable
 
-    Private ReadOnly Form As Form1
+    Private Form As Form1
 
     Public Sub New()
-        Environment.SetEnvironmentVariable("USBLRBX_I2C", "4D=08 00;49=13 80")
+        Start("4D=08 00;49=13 80")
+    End Sub
+
+    ' Starts the program on a board whose sensors read as the preset says.
+    Private Sub Start(preset As String)
+        Environment.SetEnvironmentVariable("USBLRBX_I2C", preset)
         Form = New Form1
         Form.Show()
     End Sub
@@ -141,6 +146,12 @@ Public Class Form1Tests
         F("ComboBox1").SelectedIndex = 1
         Click("Button2")
         Assert.Equal("19.50°C 13 80hex", F("Label6").Text)
+        ' Below zero the high byte's sign bit is set.
+        Form.Dispose()
+        Start("49=FF 80")
+        F("ComboBox1").SelectedIndex = 1
+        Click("Button2")
+        Assert.Equal("-0.50°C FF 80hex", F("Label6").Text)
     End Sub
 
     <Fact>
