@@ -715,16 +715,15 @@ namespace TALLELIN
         /// </summary>
         private void Init()
         {
-            IConnectionPoint pp = null;
+            IConnectionPoint connectionPoint = null;
             // These 16 bytes form the ID of the event interface. Guid(byte[]) needs exactly 16 and
             // reads the first three fields little-endian, so the array does not match the usual
             // text form byte for byte.
-            byte[] array = new byte[] { 0x70, 0x52, 0x6c, 0x27, 0xec, 0xf5, 0x5a, 0x4b, 0xb5, 0x83, 0xf4, 0xf7, 0x1d, 0xfa, 0x22, 0x4e };
-            Guid gUID = new Guid(array);
+            Guid eventInterfaceId = new Guid(new byte[] { 0x70, 0x52, 0x6c, 0x27, 0xec, 0xf5, 0x5a, 0x4b, 0xb5, 0x83, 0xf4, 0xf7, 0x1d, 0xfa, 0x22, 0x4e });
             // If the control has no connection point for this ID, the call fails through COM
             // before the list is created.
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref gUID, out pp);
-            this.m_ConnectionPoint = (IConnectionPoint) pp;
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref eventInterfaceId, out connectionPoint);
+            this.m_ConnectionPoint = connectionPoint;
             // The list is created only after the connection point is set, which keeps both fields
             // null or both set.
             this.m_aEventSinkHelpers = new ArrayList();
