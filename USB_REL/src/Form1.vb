@@ -146,7 +146,7 @@ Public Class Form1
         ' Signed whole degrees plus the second byte as 1/256 fractions; e.g. 19 and 128 give 19.50,
         ' 255 and 128 give -0.50.
         TempInC = (D + (D1 / 256))
-        Label6.Text = Format(TempInC, "0.00").ToString + "°C" + " " + Response + "hex"
+        Label6.Text = Format(TempInC, "0.00") + "°C" + " " + Response + "hex"
 
     End Sub
 
