@@ -31,7 +31,7 @@ namespace AxTALLELIN.Tests {
         }
         
         [Fact]
-        public void J15_WindowEventsReachTheWrapperWithItAsSender() {
+        public void WindowEventsReachTheWrapperWithItAsSender() {
             List<string> raised = new List<string>();
             System.EventHandler log(string name) => (sender, e) => { Assert.Same(this.ax, sender); raised.Add(name); };
             this.ax.OnCreate += log("OnCreate");
@@ -55,7 +55,7 @@ namespace AxTALLELIN.Tests {
         }
         
         [Fact]
-        public void J16_TheKeyAHandlerWritesGoesBackToTheControl() {
+        public void TheKeyAHandlerWritesGoesBackToTheControl() {
             this.ax.OnKeyPress += (sender, e) => { Assert.Equal((short)'a', e.key); e.key = (short)'B'; };
             KeyPressEventArgs press = new KeyPressEventArgs('a');
             this.Raise("OnKeyPress", press);

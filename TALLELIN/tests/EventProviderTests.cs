@@ -38,7 +38,7 @@ namespace TALLELIN.Tests
         }
 
         [Fact]
-        public void J17_EventsOfTheBareControlReachTheirDelegatesUntilRemovedOrDisposed()
+        public void EventsOfTheBareControlReachTheirDelegatesUntilRemovedOrDisposed()
         {
             this.control.OnRelayStatusChange += this.Count;
             this.ax.REL_Status = 1;

@@ -48,7 +48,7 @@ Public Class Form1Tests
     End Function
 
     <Fact>
-    Public Sub J1_StartShowsBothTabsNoDeviceAndNormalSpeed()
+    Public Sub StartShowsBothTabsNoDeviceAndNormalSpeed()
         Assert.Equal("USB REL demo", Form.Text)
         Assert.Equal("REL demo", F("TabPage1").Text)
         Assert.Equal("I²C (TWI) demo", F("TabPage2").Text)
@@ -57,13 +57,13 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J2_DeviceChoiceSetsIndexLessOne()
+    Public Sub DeviceChoiceSetsIndexLessOne()
         F("ComboBox1").SelectedIndex = 3
         Assert.Equal(2, Ax.REL_DeviceNo)
     End Sub
 
     <Fact>
-    Public Sub J3_AllRelaysOnAndOff()
+    Public Sub AllRelaysOnAndOff()
         F("ComboBox1").SelectedIndex = 1
         Click("Button1")
         Assert.Equal(&HFF, Ax.REL_Status)
@@ -72,7 +72,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J4_ToggleAllKeepsToTheEightRelays()
+    Public Sub ToggleAllKeepsToTheEightRelays()
         F("ComboBox1").SelectedIndex = 1
         Click("Button4")
         Assert.Equal(&HFF, Ax.REL_Status)
@@ -81,7 +81,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J5_ToggleRel1FlipsOnlyTheFirstRelay()
+    Public Sub ToggleRel1FlipsOnlyTheFirstRelay()
         F("ComboBox1").SelectedIndex = 1
         Click("Button1")
         Click("Button5")
@@ -91,7 +91,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J6_RelayStatusChangeShowsTheStatus()
+    Public Sub RelayStatusChangeShowsTheStatus()
         F("ComboBox1").SelectedIndex = 1
         Click("Button1")
         Assert.Equal("Status = 255", F("Label1").Text)
@@ -100,7 +100,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J7_LedBlinkWalksOneBitAndWraps()
+    Public Sub LedBlinkWalksOneBitAndWraps()
         F("ComboBox1").SelectedIndex = 1
         For Each expected As String In {"80", "40", "20", "10", "08", "04", "02", "01", "80"}
             Click("Button11")
@@ -110,7 +110,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J8_WriteEepromWritesTheTextsBytes()
+    Public Sub WriteEepromWritesTheTextsBytes()
         F("ComboBox1").SelectedIndex = 1
         F("TextBox1").Text = "AB"
         Click("Button13")
@@ -118,7 +118,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J9_ReadEepromShowsSevenBytes()
+    Public Sub ReadEepromShowsSevenBytes()
         F("ComboBox1").SelectedIndex = 1
         F("TextBox1").Text = "AB"
         Click("Button13")
@@ -127,14 +127,14 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J10_ReadAdcShowsVolts()
+    Public Sub ReadAdcShowsVolts()
         F("ComboBox1").SelectedIndex = 1
         Click("Button14")
         Assert.Equal("2.505612 V", F("Label5").Text)
     End Sub
 
     <Fact>
-    Public Sub J11_SweepDacEndsAtFullScale()
+    Public Sub SweepDacEndsAtFullScale()
         F("ComboBox1").SelectedIndex = 1
         Click("Button15")
         Assert.Equal("100%", F("Label3").Text)
@@ -142,7 +142,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J12_ReadTempShowsDegreesAndBytes()
+    Public Sub ReadTempShowsDegreesAndBytes()
         F("ComboBox1").SelectedIndex = 1
         Click("Button2")
         Assert.Equal("19.50°C 13 80hex", F("Label6").Text)
@@ -155,7 +155,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub J13_SpeedListSetsTheSpeedInItsOrder()
+    Public Sub SpeedListSetsTheSpeedInItsOrder()
         F("ComboBox2").SelectedIndex = 3
         Assert.Equal(TxI2C_Speed.High750kHz, Ax.I2C_Speed)
         F("ComboBox2").SelectedIndex = 0
